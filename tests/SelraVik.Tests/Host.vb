@@ -69,8 +69,10 @@ Public MustInherit Class Host
         If dialog Is Nothing OrElse Answers.Count = 0 Then Return
         Dim answer = Answers.Dequeue()
         Dim field = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Shown.Add(If(field IsNot Nothing, CStr(field.GetValue(dialog)), dialog.Controls.OfType(Of Label)().First().Text))
         Dim box = dialog.Controls.OfType(Of TextBox)().FirstOrDefault()
+        ' A message box keeps its text in a field of its own; an input box shows it in a label,
+        ' and the text that it offers is recorded after a bar.
+        Shown.Add(If(box Is Nothing, CStr(field.GetValue(dialog)), dialog.Controls.OfType(Of Label)().First().Text & "|" & box.Text))
         If box IsNot Nothing Then box.Text = answer
         dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = If(box Is Nothing, answer, "OK")).PerformClick()
     End Sub
