@@ -16,11 +16,24 @@ Namespace Microsoft.VisualBasic.PowerPacks
         Public Property Y2 As Integer
     End Class
 
-    ''' <summary>A control behind the form's other controls that draws its line shapes in its fore colour.</summary>
+    ''' <summary>
+    ''' A control behind the form's other controls that draws its line shapes in its fore colour;
+    ''' when the form scales to its font, the shapes scale with it.
+    ''' </summary>
     Public Class ShapeContainer
         Inherits Control
 
         Public ReadOnly Property Shapes As New List(Of Shape)
+
+        Protected Overrides Sub ScaleControl(factor As SizeF, specified As BoundsSpecified)
+            MyBase.ScaleControl(factor, specified)
+            For Each line In Shapes.OfType(Of LineShape)()
+                line.X1 = CInt(line.X1 * factor.Width)
+                line.X2 = CInt(line.X2 * factor.Width)
+                line.Y1 = CInt(line.Y1 * factor.Height)
+                line.Y2 = CInt(line.Y2 * factor.Height)
+            Next
+        End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
