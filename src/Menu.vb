@@ -54,8 +54,8 @@ Public Class Menu
     Dim RotTheBlk As Boolean
 
     ''' <summary>
-    ''' This holds the maximum extents X/Y/Z from the first scan pass, before offsets are applied,
-    ''' and MakeHeader reads it. When no entity has extents it keeps its previous value.
+    ''' This holds the maximum extents X/Y/Z from the first scan pass, shifted by the offsets
+    ''' before MakeHeader reads it. When no entity has extents it keeps its previous value.
     ''' </summary>
     Dim LimMax(2) As Double
 
@@ -352,7 +352,7 @@ Public Class Menu
         a.WriteLine("  9")
         a.WriteLine("$LIMMAX")
         a.WriteLine(" 10")
-        a.WriteLine(LTrim(LimMax(0)))
+        a.WriteLine(LTrim(Str(LimMax(0))))
         a.WriteLine(" 20")
         a.WriteLine(LTrim(Str(LimMax(1))))
         a.WriteLine("  9")
@@ -886,13 +886,14 @@ Public Class Menu
         NormVect = ArcObj.Normal
 
         ' Which stored angle becomes the DXF start (group 50) depends on the sign of the X of a
-        ' vector perpendicular to the arc normal.
+        ' vector perpendicular to the arc normal. When it is negative, the normal points down and
+        ' the arc's plane is mirrored in X: each angle a lies at π - a, and start and end swap.
         If ArcObj.Normal.GetPerpendicularVector().X >= 0 Then
             PosAng = ArcObj.StartAngle
             NegAng = ArcObj.EndAngle
         Else
-            NegAng = ArcObj.StartAngle
-            PosAng = ArcObj.EndAngle
+            NegAng = Pi - ArcObj.StartAngle
+            PosAng = Pi - ArcObj.EndAngle
         End If
 
         Transform(ArcCenter1.X, ArcCenter1.Y)
@@ -1615,6 +1616,8 @@ Public Class Menu
                 ' BeginDXF, because the header is written first and every Make* call adds them.
                 Xoffs = MinPt(0) * -1
                 Yoffs = MinPt(1) * -1
+                LimMax(0) = LimMax(0) + Xoffs
+                LimMax(1) = LimMax(1) + Yoffs
                 TextBox3.Text = Xoffs.ToString
                 TextBox4.Text = Yoffs.ToString
 
