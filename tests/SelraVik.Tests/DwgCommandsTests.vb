@@ -1,5 +1,3 @@
-Imports AcadApplication = Autodesk.AutoCAD.ApplicationServices.Application
-
 Public Class DwgCommandsTests
     Inherits Host
 
@@ -59,15 +57,15 @@ Public Class DwgCommandsTests
     Sub La_ResetVars_SetsTheStandardOnEnter()
         Run("La_ResetVars", typed:={""}, dialogs:={"OK"})
         Assert.Equal({"Systemvaribale sind nun LA Standard gesetzt..."}, Shown)
-        Assert.Equal("AM_0", AcadApplication.GetSystemVariable("CLAYER"))
-        Assert.Equal(2, AcadApplication.GetSystemVariable("FIELDEVAL"))
+        Assert.Equal("AM_0", Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("CLAYER"))
+        Assert.Equal(2, Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("FIELDEVAL"))
     End Sub
 
     <Fact>
     Sub La_ResetVars_SetsNothingOnAnotherAnswer()
-        AcadApplication.SetSystemVariable("CLAYER", "0")
+        Autodesk.AutoCAD.ApplicationServices.Application.SetSystemVariable("CLAYER", "0")
         Run("La_ResetVars", typed:={"n"})
-        Assert.Equal("0", AcadApplication.GetSystemVariable("CLAYER"))
+        Assert.Equal("0", Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("CLAYER"))
     End Sub
 
 End Class

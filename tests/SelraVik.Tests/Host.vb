@@ -1,6 +1,3 @@
-Imports System.Collections.Concurrent
-Imports System.Reflection
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -14,6 +11,7 @@ Public MustInherit Class Host
     Protected ReadOnly Shown As New List(Of String)
 
     Private ReadOnly Answers As New Queue(Of String)
+    Private Unexpected As String
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private WithEvents Timer As New Timer With {.Interval = 20}
 
@@ -53,7 +51,7 @@ Public MustInherit Class Host
         Click(Sub() CommandLine.Execute(command), dialogs)
     End Sub
 
-    ''' <summary>Runs the action, answering its dialogs; every answer must be taken.</summary>
+    ''' <summary>Runs the action, answering its dialogs; every answer must be taken, and a dialog with none left fails.</summary>
     Protected Sub Click(action As Action, Optional dialogs As String() = Nothing)
         For Each answer In If(dialogs, {})
             Answers.Enqueue(answer)
@@ -62,17 +60,23 @@ Public MustInherit Class Host
         action()
         Timer.Stop()
         Assert.Empty(Answers)
+        Assert.Null(Unexpected)
     End Sub
 
     Private Sub Timer_Tick(sender As Object, e As EventArgs) Handles Timer.Tick
         Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
-        If dialog Is Nothing OrElse Answers.Count = 0 Then Return
-        Dim answer = Answers.Dequeue()
+        If dialog Is Nothing Then Return
         Dim field = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim box = dialog.Controls.OfType(Of TextBox)().FirstOrDefault()
         ' A message box keeps its text in a field of its own; an input box shows it in a label,
         ' and the text that it offers is recorded after a bar.
         Shown.Add(If(box Is Nothing, CStr(field.GetValue(dialog)), dialog.Controls.OfType(Of Label)().First().Text & "|" & box.Text))
+        If Answers.Count = 0 Then
+            Unexpected = Shown.Last()
+            dialog.Close()
+            Return
+        End If
+        Dim answer = Answers.Dequeue()
         If box IsNot Nothing Then box.Text = answer
         dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = If(box Is Nothing, answer, "OK")).PerformClick()
     End Sub

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 Public Class MenuTests
     Inherits Host
 
@@ -37,8 +35,10 @@ Public Class MenuTests
     End Function
 
     <Fact>
-    Sub Open_NamesTheDxfFileAfterTheDrawing()
+    Sub Open_ShowsTheDrawing_AndNamesTheDxfFileAfterIt()
         Dim numbered = Cad2Cnc("123456_Blech.dwg")
+        Assert.Equal(16, numbered.Icon.Width)
+        Assert.Equal("123456_Blech.dwg", numbered.Controls("TextBox1").Text)
         Assert.Equal("V:\DXF\123456.dxf", numbered.Controls("TextBox5").Text)
         Assert.Equal("Beginnen mit Taste Start!", numbered.Controls("lbInfo").Text)
         Dim other = Cad2Cnc("Teil.dwg")
@@ -57,12 +57,12 @@ Public Class MenuTests
 
     <Fact>
     Sub Start_WritesTheShiftedExtentsIntoTheHeader_WithDecimalPoints()
-        Dim culture = Thread.CurrentThread.CurrentCulture
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
         Try
             Press(Cad2Cnc("123456_Blech.dwg", "AcDbLine;AM_0;120;-35;220.5;15"), "cmdApply")
         Finally
-            Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
         Assert.Equal({"LINE Kontur 4 0 0 100.5 50"}, Dxf("V:\DXF\123456.dxf"))
         Assert.Equal({"100.5 50", "100.5 50", "50.25 25", "50"},
