@@ -235,6 +235,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
+        Public Sub GetStretchPoints(points As Point3dCollection)
+            points.AddRange(ExtentPoints())
+        End Sub
+
         Protected Overridable Function ExtentPoints() As IEnumerable(Of Point3d)
             Return {}
         End Function
@@ -352,10 +356,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Number(5 + 3 * index)
         End Function
 
-        Public Sub GetStretchPoints(points As Point3dCollection)
-            points.AddRange(ExtentPoints())
-        End Sub
-
         Protected Overrides Function ExtentPoints() As IEnumerable(Of Point3d)
             Return Enumerable.Range(0, NumberOfVertices).Select(Function(i) Point(3 + 3 * i))
         End Function
@@ -366,10 +366,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Friend Sub New(values As String())
             MyBase.New(values)
-        End Sub
-
-        Public Sub GetStretchPoints(points As Point3dCollection)
-            points.AddRange(ExtentPoints())
         End Sub
 
         Protected Overrides Function ExtentPoints() As IEnumerable(Of Point3d)
