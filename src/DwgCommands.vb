@@ -21,7 +21,7 @@ Public Class DwgCommands
 
 
         Do
-            ' Returns True only for numeric input. An empty or cancelled entry sets the number to
+            ' Returns True only for a whole number. An empty or cancelled entry sets the number to
             ' 0, which ends the loop.
             bGutErhalten = f_GetDwgNr(lngDwgNr)
 
@@ -81,7 +81,8 @@ Public Class DwgCommands
                     lngDwgNr = 0
                     If MsgBox("Zeichnung " & strFile & _
                               " überschreiben?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                        doc.Database.Save()
+                        doc.Database.SaveAs(strFile, True, _
+                                            DwgVersion.AC1024, doc.Database.SecurityParameters)
                     End If
                 Else
                     ' The number is cleared before saving, so the loop ends after one attempt,
@@ -112,6 +113,7 @@ Public Class DwgCommands
         Dim spres As PromptResult
 
         sopt.DefaultValue = "J"
+        sopt.UseDefaultValue = True
         spres = doc.Editor.GetString(sopt)
 
         ' Only "J" or "j" applies the settings. Enter alone takes the default "J".
@@ -168,13 +170,12 @@ Public Class DwgCommands
 
         If strNr.Length < 1 Then
             lngNr = 0
-        ElseIf IsNumeric(strNr) Then
-            lngNr = Convert.ToInt64(strNr)
+        ElseIf Long.TryParse(strNr, lngNr) Then
             f_GetDwgNr = True
         Else
             Application.ShowAlertDialog("Falsche Eingabe, 0 - 999999" & strNr)
-            ' A non-numeric entry gives a value above 0 with result False, so callers prompt
-            ' again.
+            ' Any other entry, such as 12.5 or 12a, gives a value above 0 with result False, so
+            ' callers prompt again.
             lngNr = 9999999
         End If
 

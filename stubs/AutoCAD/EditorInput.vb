@@ -11,6 +11,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class PromptStringOptions
         Public ReadOnly Property Message As String
         Public Property DefaultValue As String = ""
+        Public Property UseDefaultValue As Boolean
 
         Public Sub New(message As String)
             Me.Message = message
@@ -65,13 +66,13 @@ Namespace Autodesk.AutoCAD.EditorInput
 
         ''' <summary>
         ''' Writes the message to the command line and takes the next input line: an empty line gives
-        ''' the default, the end of the input an empty answer.
+        ''' the default where UseDefaultValue is set, the end of the input an empty answer.
         ''' </summary>
         Public Function GetString(options As PromptStringOptions) As PromptResult
             Console.Write(options.Message)
             Dim line = CommandLine.ReadLine()
             If line Is Nothing Then Return New PromptResult("")
-            Return New PromptResult(If(line = "", options.DefaultValue, line))
+            Return New PromptResult(If(line = "" AndAlso options.UseDefaultValue, options.DefaultValue, line))
         End Function
 
         ''' <summary>Selects the entities on the layers that the filter names (group 8, ignoring case).</summary>

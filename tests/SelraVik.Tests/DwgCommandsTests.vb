@@ -19,9 +19,10 @@ Public Class DwgCommandsTests
     End Sub
 
     <Fact>
-    Sub La_lddwg_RefusesANonNumericEntry()
-        Run("La_lddwg", dialogs:={"12a", "OK", "OK", ""})
-        Assert.Equal("Falsche Eingabe, 0 - 99999912a", Shown(1))
+    Sub La_lddwg_RefusesAnEntryThatIsNoWholeNumber()
+        Run("La_lddwg", dialogs:={"12.5", "OK", "OK", "12a", "OK", "OK", ""})
+        Assert.Equal("Falsche Eingabe, 0 - 99999912.5", Shown(1))
+        Assert.Equal("Falsche Eingabe, 0 - 99999912a", Shown(4))
         Assert.Equal("Drawing1.dwg", Documents.MdiActiveDocument.Name)
     End Sub
 
@@ -34,16 +35,15 @@ Public Class DwgCommandsTests
     End Sub
 
     <Fact>
-    Sub La_savdwg_AsksBeforeOverwriting_AndSavesTheDrawingOnYesOnly()
+    Sub La_savdwg_AsksBeforeOverwriting_AndOverwritesOnYesOnly()
         Open("Blech.dwg", Plate)
         Drawing("C:\d\dwg001\001234.dwg", "old")
-        File.WriteAllText("Blech.dwg", "")
         Run("La_savdwg", dialogs:={"1234", "No"})
         Assert.Equal("Zeichnung C:\d\dwg001\001234.dwg überschreiben?", Shown(1))
-        Assert.Equal("", File.ReadAllText("Blech.dwg"))
-        Run("La_savdwg", dialogs:={"1234", "Yes"})
-        Assert.Equal({Plate}, File.ReadAllLines("Blech.dwg"))
         Assert.Equal({"old"}, File.ReadAllLines("C:\d\dwg001\001234.dwg"))
+        Run("La_savdwg", dialogs:={"1234", "Yes"})
+        Assert.Equal({Plate}, File.ReadAllLines("C:\d\dwg001\001234.dwg"))
+        Assert.Equal("C:\d\dwg001\001234.dwg", Documents.MdiActiveDocument.Name)
     End Sub
 
     <Fact>
