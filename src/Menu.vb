@@ -381,6 +381,8 @@ Public Class Menu
         a.WriteLine("TABLE")
         a.WriteLine("  2")
         a.WriteLine("Layer")
+        a.WriteLine("  0")
+        a.WriteLine("LAYER")
         a.WriteLine("  2")
         ' Only the contour layer is declared in the table. Entities on the other layers name their
         ' layer by group 8 alone.
@@ -501,7 +503,7 @@ Public Class Menu
         a.WriteLine(" 20")
         a.WriteLine(Py1)
         a.WriteLine(" 30")
-        a.WriteLine("0,0")
+        a.WriteLine("0.0")
         a.WriteLine(" 40")
         a.WriteLine(TxtHoehe)
         a.WriteLine(" 41")
@@ -768,7 +770,7 @@ Public Class Menu
         If DebugPolyline Then
             TextStr = "POLYLINE - Koordinaten" & Chr(13) & Chr(10) & "Vertics = " & ArcLength.ToString
             ik = 0
-            For i = 0 To ArcLength
+            For i = 0 To ArcLength - 1
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "B" & ik & " = " & PolyObj.GetBulgeAt(ik).ToString
@@ -776,7 +778,7 @@ Public Class Menu
             Next i
         End If
 
-        For i = 0 To ArcLength
+        For i = 0 To ArcLength - 1
 
             Transform(ReadPoints(i).X, ReadPoints(i).Y)
 
@@ -784,7 +786,7 @@ Public Class Menu
 
         If DebugPolyline Then
             ik = 0
-            For i = 0 To ArcLength
+            For i = 0 To ArcLength - 1
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 ik = ik + 1
@@ -1292,10 +1294,12 @@ Public Class Menu
         SavTransX = TransX
         SavTransY = TransY
         ObjRotSav = TransRot
+        TransX = TransX * ObjXscale
+        TransY = TransY * ObjYscale
 
         TransRot = TransRot + ObjRot
         If TransRot > (2 * Pi) Then
-            TransRot = (2 * Pi) - TransRot
+            TransRot = TransRot - (2 * Pi)
         End If
         ' A negative rotation sum is wrapped by adding 2π, so -π/2 becomes 3π/2.
         If TransRot < 0 Then
@@ -1329,7 +1333,7 @@ Public Class Menu
             acBlkTable = CType(Trans.GetObject(db.BlockTableId,
                        OpenMode.ForRead), BlockTable)
 
-            acBlkTableRecord = CType(Trans.GetObject(acBlkTable(BlockTableRecord.ModelSpace),
+            acBlkTableRecord = CType(Trans.GetObject(acBlkTable(BlkRef.Name),
                                              OpenMode.ForRead), BlockTableRecord)
 
 
@@ -1488,7 +1492,9 @@ Public Class Menu
         End If
 
 
-        ' Only reads happen inside, so the transaction is never committed and ends on dispose.
+        ' Only reads happen inside, so the transaction is never committed and ends on dispose. An
+        ' error in the block, a DXF file that cannot be created among them, ends it at once.
+        Err.Clear()
         Using Trans As Transaction = db.TransactionManager.StartTransaction()
 
             ' Selection mit Objekte erfolgt eine Abfrage
@@ -1694,9 +1700,13 @@ Public Class Menu
 
         End Using
 
-        ' Every entity type without a handler counts as not transferred, which turns the status
+        ' An error that ended the block above leaves the DXF file unwritten or unfinished. Else
+        ' every entity type without a handler counts as not transferred. Both turn the status
         ' line red.
-        If ErrElementCount > 0 Then
+        If Err.Number <> 0 Then
+            lbInfo.BackColor = System.Drawing.Color.Red
+            lbInfo.Text = "Fehler!  DXF Datei nicht geschrieben!"
+        ElseIf ErrElementCount > 0 Then
             lbInfo.BackColor = System.Drawing.Color.Red
             lbInfo.Text = "Fehler!  " & Str(ErrElementCount) & " Objekte nicht übertragen!"
 
@@ -1712,7 +1722,10 @@ Public Class Menu
 
     Private Sub cmdApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdApply.Click
 
+        ' The export lets the form's events run, so Start stays off until it has ended.
+        cmdApply.Enabled = False
         MachEinDxf()
+        cmdApply.Enabled = True
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
@@ -1721,11 +1734,11 @@ Public Class Menu
 
     Private Sub MakeDxfPath()
 
-        ' This expects a drawing name of at least six characters, because Substring(0, 6) throws
-        ' on shorter names. "123456_Blech.dwg" gives ExportPfad\123456.dxf. Other names go to
-        ' C:\temp with their last four characters, the extension with its dot, cut off, so
-        ' "Teil.dwg" gives C:\temp\Teil.dxf.
-        If IsNumeric(DwgName.Substring(0, 6)) Then
+        ' A drawing name that starts with six digits, "123456_Blech.dwg", gives
+        ' ExportPfad\123456.dxf. Other names, shorter ones among them, go to C:\temp with their
+        ' last four characters, the extension with its dot, cut off, so "Teil.dwg" gives
+        ' C:\temp\Teil.dxf.
+        If DwgName.Length >= 6 AndAlso IsNumeric(DwgName.Substring(0, 6)) Then
             ExportFile = ExportPfad &
             "\" & DwgName.Substring(0, 6) & ".dxf"
             Exit Sub

@@ -43,7 +43,8 @@ Public Class MenuTests
         Assert.Equal("Beginnen mit Taste Start!", numbered.Controls("lbInfo").Text)
         Dim other = Cad2Cnc("Teil.dwg")
         Assert.Equal("C:\temp\Teil.dxf", other.Controls("TextBox5").Text)
-        Assert.Equal(2, Application.OpenForms.OfType(Of SelraVik.Menu)().Count())
+        Assert.Equal("C:\temp\1.dxf", Cad2Cnc("1.dwg").Controls("TextBox5").Text)
+        Assert.Equal(3, Application.OpenForms.OfType(Of SelraVik.Menu)().Count())
     End Sub
 
     <Fact>
@@ -53,6 +54,8 @@ Public Class MenuTests
         Assert.Equal({"LINE Kontur 4 0 0 100 0", "CIRCLE Kontur 4 50 50 10", "ARC Kontur 4 50 50 30 0 90"}, Dxf("V:\DXF\123456.dxf"))
         Assert.Equal("Übertragung OK, beginnen mit Taste Start!", menu.Controls("lbInfo").Text)
         Assert.Equal({"3", "3", "-100", "-50"}, {"TextBox2", "TextBox6", "TextBox3", "TextBox4"}.Select(Function(box) menu.Controls(box).Text))
+        Dim lines = File.ReadAllLines("V:\DXF\123456.dxf")
+        Assert.Equal({"  0", "LAYER", "  2", "Kontur"}, lines.Skip(Array.IndexOf(lines, "Layer") + 1).Take(4))
     End Sub
 
     <Fact>
@@ -87,8 +90,8 @@ Public Class MenuTests
         Press(Cad2Cnc("123456_Blech.dwg", "AcDbText;AM_6;10;20;5;0;A", "AcDbText;AM_0;10;20;5;90;B",
                       "AcDbMText;AM_0;isocp;20;40;5;0;30;C", "AcDbMText;AM_6;Laser sans Serif;20;40;5;0;30;D",
                       "AcDbMText;AM_6;Standard;20;40;5;0;30;E"), "cmdApply")
-        Assert.Equal({"TEXT LaserText 2 10 20 0,0 5 0.85 A 0", "TEXT Gravur 2 10 20 0,0 5 0.85 B 90",
-                      "TEXT Gravur 2 20 35 0,0 5 0.85 C 0", "TEXT LaserText 2 20 35 0,0 5 0.85 D 0"}, Dxf("V:\DXF\123456.dxf"))
+        Assert.Equal({"TEXT LaserText 2 10 20 0 5 0.85 A 0", "TEXT Gravur 2 10 20 0 5 0.85 B 90",
+                      "TEXT Gravur 2 20 35 0 5 0.85 C 0", "TEXT LaserText 2 20 35 0 5 0.85 D 0"}, Dxf("V:\DXF\123456.dxf"))
     End Sub
 
     <Fact>
@@ -102,7 +105,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Sub Start_ReportsUnknownEntities_AndAnEmptySelection()
+    Sub Start_ReportsUnknownEntities_AnEmptySelection_AndAFileThatCannotBeWritten()
         Dim menu = Cad2Cnc("123456_Blech.dwg", "AcDbLine;AM_0;0;0;10;0", "AcDbHatch;AM_0")
         Press(menu, "cmdApply")
         Assert.Equal("Fehler!   1 Objekte nicht übertragen!", menu.Controls("lbInfo").Text)
@@ -113,6 +116,11 @@ Public Class MenuTests
         Press(empty, "cmdApply")
         Assert.Contains("Selection Fehler", empty.Controls("tb_info1").Text)
         Assert.False(File.Exists("V:\DXF\654321.dxf"))
+
+        Directory.CreateDirectory("V:\DXF\777777.dxf")
+        Dim locked = Cad2Cnc("777777.dwg", "AcDbLine;AM_0;0;0;10;0")
+        Press(locked, "cmdApply")
+        Assert.Equal("Fehler!  DXF Datei nicht geschrieben!", locked.Controls("lbInfo").Text)
     End Sub
 
     <Fact>
