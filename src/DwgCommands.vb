@@ -25,7 +25,7 @@ Public Class DwgCommands
             ' 0, which ends the loop.
             bGutErhalten = f_GetDwgNr(lngDwgNr)
 
-            If lngDwgNr > 0 Then
+            If bGutErhalten And lngDwgNr > 0 Then
                 Dim strNr As String = String.Format("{0:1}", lngDwgNr.ToString("D6"))
                 Dim strPath As String
                 Dim strFile As String
@@ -65,7 +65,7 @@ Public Class DwgCommands
         Do
             bGutErhalten = f_GetDwgNr(lngDwgNr)
 
-            If lngDwgNr > 0 Then
+            If bGutErhalten And lngDwgNr > 0 Then
                 Dim strNr As String = String.Format("{0:1}", lngDwgNr.ToString("D6"))
                 Dim strPath As String
                 Dim strFile As String

@@ -20,16 +20,15 @@ Public Class DwgCommandsTests
 
     <Fact>
     Sub La_lddwg_RefusesAnEntryThatIsNoWholeNumber()
-        Run("La_lddwg", dialogs:={"12.5", "OK", "OK", "12a", "OK", "OK", ""})
-        Assert.Equal("Falsche Eingabe, 0 - 99999912.5", Shown(1))
-        Assert.Equal("Falsche Eingabe, 0 - 99999912a", Shown(4))
+        Run("La_lddwg", dialogs:={"12.5", "OK", "12a", "OK", ""})
+        Assert.Equal({"Falsche Eingabe, 0 - 99999912.5", "Zeichnungsnummer eingeben|9999999", "Falsche Eingabe, 0 - 99999912a"}, Shown.GetRange(1, 3))
         Assert.Equal("Drawing1.dwg", Documents.MdiActiveDocument.Name)
     End Sub
 
     <Fact>
-    Sub La_savdwg_SavesTheDrawingUnderTheNumber()
+    Sub La_savdwg_SavesTheDrawingUnderTheNumber_AndAsksAgainAfterAWrongEntry()
         Open("Blech.dwg", Plate)
-        Run("La_savdwg", dialogs:={"1234"})
+        Run("La_savdwg", dialogs:={"12a", "OK", "1234"})
         Assert.Equal({Plate}, File.ReadAllLines("C:\d\dwg001\001234.dwg"))
         Assert.Equal("C:\d\dwg001\001234.dwg", Documents.MdiActiveDocument.Name)
     End Sub
