@@ -155,8 +155,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits DBObject
         Implements IEnumerable
 
-        Public Const ModelSpace As String = "*Model_Space"
-
         Private ReadOnly Drawing As Database
 
         Friend Sub New(drawing As Database)
