@@ -26,7 +26,7 @@ Public Class DwgCommands
             bGutErhalten = f_GetDwgNr(lngDwgNr)
 
             If bGutErhalten And lngDwgNr > 0 Then
-                Dim strNr As String = String.Format("{0:1}", lngDwgNr.ToString("D6"))
+                Dim strNr As String = lngDwgNr.ToString("D6")
                 Dim strPath As String
                 Dim strFile As String
 
@@ -66,7 +66,7 @@ Public Class DwgCommands
             bGutErhalten = f_GetDwgNr(lngDwgNr)
 
             If bGutErhalten And lngDwgNr > 0 Then
-                Dim strNr As String = String.Format("{0:1}", lngDwgNr.ToString("D6"))
+                Dim strNr As String = lngDwgNr.ToString("D6")
                 Dim strPath As String
                 Dim strFile As String
 
