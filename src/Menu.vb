@@ -533,11 +533,8 @@ Public Class Menu
         Dim FiStart As Double
         Dim FiEnd As Double
         Dim AltTestfile As String
-        Dim midpoint1 As Point2d = New Point2d()
-        Dim midpoint2 As Point2d = New Point2d()
         Dim newppt As Point2d = New Point2d()
         Dim ArcCenter As Point2d = New Point2d()
-        Dim midpoint As Point2d = New Point2d()
         Dim Bogen As Boolean
         Dim LastPx As Double
         Dim LastPy As Double
@@ -576,9 +573,7 @@ Public Class Menu
 
         ' Normalenwinkel Sehne zur X Achse.
 
-        midpoint1 = New Point2d(P1.X, P1.Y)
-        midpoint2 = New Point2d(P2.X, P2.Y)
-        Normalenwinkel = midpoint1.GetVectorTo(midpoint2).Angle
+        Normalenwinkel = P1.GetVectorTo(P2).Angle
         NormalenwinkelGrad = (180 / Pi) * Normalenwinkel
 
         ' Richtung vom Startpunkt zum Mittelpunkt
@@ -598,21 +593,18 @@ Public Class Menu
 
         ' Mittelpunktberechnung MP2
 
-        Dim getpur = PolarPoints(New Point2d(midpoint1.X, midpoint1.Y), Mittelpunktwinkel, Math.Abs(ArcRad))
-        midpoint = CType(getpur, Point2d)
-
-        ArcCenter = New Point2d(midpoint.X, midpoint.Y)
+        ArcCenter = CType(PolarPoints(P1, Mittelpunktwinkel, Math.Abs(ArcRad)), Point2d)
 
         ' DXF arcs always run counter-clockwise from group 50 to group 51. A negative bulge runs
         ' clockwise from P1 to P2, so start and end swap. In the bulge 0.4142 example above, the
         ' angles are 225° to P1 and 315° to P2. The angles stay in radians, and the caller
         ' converts them to degrees.
         If ArcBulge < 0 Then
-            FiStart = ArcCenter.GetVectorTo(midpoint2).Angle
-            FiEnd = ArcCenter.GetVectorTo(midpoint1).Angle
+            FiStart = ArcCenter.GetVectorTo(P2).Angle
+            FiEnd = ArcCenter.GetVectorTo(P1).Angle
         Else
-            FiStart = ArcCenter.GetVectorTo(midpoint1).Angle
-            FiEnd = ArcCenter.GetVectorTo(midpoint2).Angle
+            FiStart = ArcCenter.GetVectorTo(P1).Angle
+            FiEnd = ArcCenter.GetVectorTo(P2).Angle
         End If
 
 
@@ -813,9 +805,9 @@ Public Class Menu
 
             Else
 
-                Dim midpoint1 As Point2d = New Point2d(ReadPoints(i).X, ReadPoints(i).Y)
-                Dim midpoint2 As Point2d = New Point2d(ReadPoints(i + 1).X, ReadPoints(i + 1).Y)
-                Arc = CalcPolyArc(midpoint1, midpoint2, Bulge)
+                Dim SegStart As Point2d = New Point2d(ReadPoints(i).X, ReadPoints(i).Y)
+                Dim SegEnd As Point2d = New Point2d(ReadPoints(i + 1).X, ReadPoints(i + 1).Y)
+                Arc = CalcPolyArc(SegStart, SegEnd, Bulge)
 
                 MakeArc(LTrim(Str(Arc.Xc + Xoffs)),
                     LTrim(Str(Arc.Yc + Yoffs)),
@@ -840,9 +832,9 @@ Public Class Menu
                     LTrim(Str(ReadPoints(0).X + Xoffs)),
                     LTrim(Str(ReadPoints(0).Y + Yoffs)), LayT)
             Else
-                Dim midpoint1 As Point2d = New Point2d(ReadPoints(i).X, ReadPoints(i).Y)
-                Dim midpoint2 As Point2d = New Point2d(ReadPoints(0).X, ReadPoints(0).Y)
-                Arc = CalcPolyArc(midpoint1, midpoint2, PolyObj.GetBulgeAt(ik))
+                Dim SegStart As Point2d = New Point2d(ReadPoints(i).X, ReadPoints(i).Y)
+                Dim SegEnd As Point2d = New Point2d(ReadPoints(0).X, ReadPoints(0).Y)
+                Arc = CalcPolyArc(SegStart, SegEnd, PolyObj.GetBulgeAt(ik))
 
                 MakeArc(LTrim(Str(Arc.Xc + Xoffs)),
                     LTrim(Str(Arc.Yc + Yoffs)),
