@@ -69,7 +69,7 @@ Public Class Menu
     Dim OutLAsTxtLayer As String
 
     ''' <summary>
-    ''' Index 0 is unused. The LayT and Textlg values 1 to 4 used by the Make* methods index these
+    ''' Index 0 is unused. The LayT values 1 to 4 used by the Make* methods index these
     ''' arrays directly: 1 Kontur, 2 Biegelinie, 3 Gravur, 4 LaserText.
     ''' </summary>
     Dim sLayerName(4) As String
@@ -1027,12 +1027,11 @@ Public Class Menu
         Dim LayT As Integer
         Dim TxtStyle As String
         Dim LayerCheck As String
-        Dim Textlg As Integer
         Dim AlignRel As Integer
         Dim LineSpacR As Double
         Dim LineSpac As Integer
         Dim TextWidth As Double
-        Dim TextError As Boolean
+        Dim TextOk As Boolean
 
 
         TextPos(0) = MTxtObj.Location.X
@@ -1048,26 +1047,26 @@ Public Class Menu
         AlignRel = Int(MTxtObj.Attachment)
         LineSpac = Int(MTxtObj.LineSpacingStyle)
 
-        Textlg = 1
-        TextError = True
+        LayT = 1
+        TextOk = True
         IsGravur = False
         IsLaserText = False
 
         ' For MText the text style, not the entity layer, chooses the output layer. The gravure
-        ' font goes to layer 3 and the laser font to layer 4. Any other style leaves TextError
-        ' False, and then nothing is written.
+        ' font goes to layer 3 and the laser font to layer 4. Any other style sets TextOk
+        ' to False, and then nothing is written.
         LayerCheck = MTxtObj.TextStyleName
 
         ' Textstil bestimmt den Ausgabelayer
         If (Trim(LayerCheck) = Trim(GravurFont)) Then
             IsGravur = True
-            Textlg = 3
+            LayT = 3
 
         ElseIf (Trim(LayerCheck) = Trim(LaserTextFont)) Then
             IsLaserText = True
-            Textlg = 4
+            LayT = 4
         Else
-            TextError = False
+            TextOk = False
         End If
 
 
@@ -1118,7 +1117,7 @@ Public Class Menu
             MsgBox("AcDbMText Text= " & TextStr)
         End If
 
-        If TextError = True Then
+        If TextOk = True Then
 
             If DebugText Then
                 DebugStr = "Text - Koordinaten" & Chr(13) & Chr(10) & "X = " & TextPos(0).ToString
@@ -1136,7 +1135,7 @@ Public Class Menu
             LTrim(Str(TextPos(1) + Yoffs - TextHoehe)),
             LTrim(Str(TextHoehe)),
             LTrim(Str(TextWinkel)),
-            LTrim(TextStr), Textlg, LTrim(Str(dTextlgFaktor)))
+            LTrim(TextStr), LayT, LTrim(Str(dTextlgFaktor)))
 
         End If
 
@@ -1153,7 +1152,7 @@ Public Class Menu
         Dim TextHoehe As Double
         Dim TextWinkel As Double
         Dim LayerCheck As String
-        Dim Textlg As Integer
+        Dim LayT As Integer
 
         TextPos(0) = TxtObj.Position.X
         TextPos(1) = TxtObj.Position.Y
@@ -1167,11 +1166,11 @@ Public Class Menu
         Transform(TextPos(0), TextPos(1))
 
 
-        Textlg = 3
+        LayT = 3
         ' Both gravure and laser text input layers default to AM_6, so with the defaults every
         ' DBText is written to layer 4.
         If LayerCheck = InLasTxtLayer Then
-            Textlg = 4
+            LayT = 4
         End If
 
         If DebugText = True Then
@@ -1189,7 +1188,7 @@ Public Class Menu
                     LTrim(Str(TextPos(1) + Yoffs)),
                     LTrim(Str(TextHoehe)),
                     LTrim(Str(TextWinkel)),
-                    LTrim(TextStr), Textlg, LTrim(Str(dTextlgFaktor)))
+                    LTrim(TextStr), LayT, LTrim(Str(dTextlgFaktor)))
 
         GetText = Err.Number = 0
         On Error GoTo 0
