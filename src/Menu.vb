@@ -649,7 +649,7 @@ Public Class Menu
         Dim SegText As String
         Dim ik As Integer
         Dim ArcAdr As Long
-        Dim ArcLength As Long
+        Dim LastIndex As Long
         Dim LayType As String
         Dim LayT As Integer
         Dim ArcS As String
@@ -676,14 +676,13 @@ Public Class Menu
         ' Only straight segments between consecutive stretch points are written. Bulges and a
         ' closing segment are not read for 2D polylines.
         PolyObj.GetStretchPoints(ReadPoints)
-        ' This is the last index, not the count: 5 points give ArcLength 4 and segments 0-1
-        ' through 3-4.
-        ArcLength = ReadPoints.Count - 1
+        ' 5 points give LastIndex 4 and segments 0-1 through 3-4.
+        LastIndex = ReadPoints.Count - 1
 
         If Debug2dPolyl Then
-            TextStr = "POLYLINE 2D - Koordinaten" & Chr(13) & Chr(10) & "Vertics = " & ArcLength.ToString
+            TextStr = "POLYLINE 2D - Koordinaten" & Chr(13) & Chr(10) & "Vertics = " & LastIndex.ToString
             ik = 0
-            For i = 0 To ArcLength
+            For i = 0 To LastIndex
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Z" & ik & " = " & ReadPoints(i).Z.ToString
@@ -691,13 +690,13 @@ Public Class Menu
             Next i
         End If
 
-        For i = 0 To ArcLength
+        For i = 0 To LastIndex
             Transform(ReadPoints(i).X, ReadPoints(i).Y)
         Next i
 
         If Debug2dPolyl Then
             ik = 0
-            For i = 0 To ArcLength
+            For i = 0 To LastIndex
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Z" & ik & " = " & ReadPoints(i).Z.ToString
@@ -706,7 +705,7 @@ Public Class Menu
             MsgBox(TextStr, MsgBoxStyle.Information)
         End If
 
-        For i = 0 To ArcLength - 1
+        For i = 0 To LastIndex - 1
 
             MakeLine(LTrim(Str(ReadPoints(i).X + Xoffs)),
                 LTrim(Str(ReadPoints(i).Y + Yoffs)),
@@ -730,7 +729,7 @@ Public Class Menu
         Dim ik As Integer
         Dim Arc As DxfArc
         Dim ArcAdr As Long
-        Dim ArcLength As Long
+        Dim VertexCount As Long
         Dim LayType As String
         Dim LayT As Integer
         Dim ArcS As String
@@ -757,12 +756,12 @@ Public Class Menu
         End If
 
         PolyObj.GetStretchPoints(ReadPoints)
-        ArcLength = PolyObj.NumberOfVertices
+        VertexCount = PolyObj.NumberOfVertices
 
         If DebugPolyline Then
-            TextStr = "POLYLINE - Koordinaten" & Chr(13) & Chr(10) & "Vertics = " & ArcLength.ToString
+            TextStr = "POLYLINE - Koordinaten" & Chr(13) & Chr(10) & "Vertics = " & VertexCount.ToString
             ik = 0
-            For i = 0 To ArcLength - 1
+            For i = 0 To VertexCount - 1
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "B" & ik & " = " & PolyObj.GetBulgeAt(ik).ToString
@@ -770,7 +769,7 @@ Public Class Menu
             Next i
         End If
 
-        For i = 0 To ArcLength - 1
+        For i = 0 To VertexCount - 1
 
             Transform(ReadPoints(i).X, ReadPoints(i).Y)
 
@@ -778,7 +777,7 @@ Public Class Menu
 
         If DebugPolyline Then
             ik = 0
-            For i = 0 To ArcLength - 1
+            For i = 0 To VertexCount - 1
                 TextStr = TextStr & Chr(13) & Chr(10) & "X" & ik & " = " & ReadPoints(i).X.ToString
                 TextStr = TextStr & Chr(13) & Chr(10) & "Y" & ik & " = " & ReadPoints(i).Y.ToString
                 ik = ik + 1
@@ -792,7 +791,7 @@ Public Class Menu
         ' A polyline with n vertices has n-1 open segments, so i stops at n-2 and each segment
         ' joins ReadPoints(i) to ReadPoints(i + 1). ik always equals i and is the vertex index
         ' whose bulge describes the segment that starts there.
-        For i = 0 To ArcLength - 2
+        For i = 0 To VertexCount - 2
 
             Bulge = PolyObj.GetBulgeAt(ik)
 
