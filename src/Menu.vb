@@ -290,7 +290,7 @@ Public Class Menu
 
         Dim ObjX1 As Double
         Dim ObjY1 As Double
-        Dim DBText As String
+        Dim DebugStr As String
 
         ObjX1 = PtX
         ObjY1 = PtY
@@ -302,18 +302,18 @@ Public Class Menu
         PtY = (ObjX1 * TransX * Math.Sin(TransRot) + ObjY1 * TransY * Math.Cos(TransRot))
 
         If DebugTransform = True Then
-            DBText = "Transformation von Koordinaten" & Chr(13)
-            DBText = DBText & "Input X=     " & ObjX1.ToString & Chr(13)
-            DBText = DBText & "Input Y=     " & ObjY1.ToString & Chr(13)
-            DBText = DBText & "Output X=    " & PtX.ToString & Chr(13)
-            DBText = DBText & "Output Y=    " & PtY.ToString & Chr(13)
-            DBText = DBText & "Scale X=     " & TransX.ToString & Chr(13)
-            DBText = DBText & "Scale Y=     " & TransY.ToString & Chr(13)
-            DBText = DBText & "Rad =        " & TransRot.ToString & Chr(13)
-            DBText = DBText & "Winkel =     " & (TransRot * 180 / Pi).ToString & Chr(13)
-            DBText = DBText & "SIN(Alpha) = " & System.Math.Sin(TransRot).ToString & Chr(13)
-            DBText = DBText & "COS(Alpha) = " & System.Math.Cos(TransRot).ToString & Chr(13)
-            MsgBox(DBText, MsgBoxStyle.Information)
+            DebugStr = "Transformation von Koordinaten" & Chr(13)
+            DebugStr = DebugStr & "Input X=     " & ObjX1.ToString & Chr(13)
+            DebugStr = DebugStr & "Input Y=     " & ObjY1.ToString & Chr(13)
+            DebugStr = DebugStr & "Output X=    " & PtX.ToString & Chr(13)
+            DebugStr = DebugStr & "Output Y=    " & PtY.ToString & Chr(13)
+            DebugStr = DebugStr & "Scale X=     " & TransX.ToString & Chr(13)
+            DebugStr = DebugStr & "Scale Y=     " & TransY.ToString & Chr(13)
+            DebugStr = DebugStr & "Rad =        " & TransRot.ToString & Chr(13)
+            DebugStr = DebugStr & "Winkel =     " & (TransRot * 180 / Pi).ToString & Chr(13)
+            DebugStr = DebugStr & "SIN(Alpha) = " & System.Math.Sin(TransRot).ToString & Chr(13)
+            DebugStr = DebugStr & "COS(Alpha) = " & System.Math.Cos(TransRot).ToString & Chr(13)
+            MsgBox(DebugStr, MsgBoxStyle.Information)
         End If
 
     End Sub
@@ -1251,7 +1251,7 @@ Public Class Menu
         Dim ObjY1 As Double
         Dim XOffsNeu As Double
         Dim YOffsNeu As Double
-        Dim DBText As String
+        Dim DebugStr As String
         Dim acBlkTable As BlockTable
         Dim acBlkTableRecord As BlockTableRecord
         Dim acSSet As SelectionSet
@@ -1298,23 +1298,23 @@ Public Class Menu
 
         If DebugBlock Then
 
-            DBText = "Block Ref NAme = " & BlkRef.Name
+            DebugStr = "Block Ref NAme = " & BlkRef.Name
 
-            DBText = DBText & Chr(13) & Chr(10) & "Block - Koordinaten"
-            DBText = DBText & Chr(13) & Chr(10) & "X         = " & Objpt.X.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "Y         = " & Objpt.Y.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "Z         = " & Objpt.Z.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "ScaleX    = " & ObjXscale.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "ScaleY    = " & ObjYscale.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "Rot (Rad) = " & ObjRot.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "Winkel    = " & (ObjRot * 180 / Pi).ToString
-            DBText = DBText & Chr(13) & Chr(10) & "TransX    = " & TransX.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "TransY    = " & TransY.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "SavTransX = " & SavTransX.ToString
-            DBText = DBText & Chr(13) & Chr(10) & "SavTransY = " & SavTransY.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "Block - Koordinaten"
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "X         = " & Objpt.X.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "Y         = " & Objpt.Y.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "Z         = " & Objpt.Z.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "ScaleX    = " & ObjXscale.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "ScaleY    = " & ObjYscale.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "Rot (Rad) = " & ObjRot.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "Winkel    = " & (ObjRot * 180 / Pi).ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "TransX    = " & TransX.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "TransY    = " & TransY.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "SavTransX = " & SavTransX.ToString
+            DebugStr = DebugStr & Chr(13) & Chr(10) & "SavTransY = " & SavTransY.ToString
 
 
-            MsgBox(DBText, MsgBoxStyle.Information)
+            MsgBox(DebugStr, MsgBoxStyle.Information)
         End If
 
 
