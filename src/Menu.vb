@@ -66,7 +66,7 @@ Public Class Menu
     Dim OutKonturLayer As String
     Dim OutBiegeLayer As String
     Dim OutGravurLayer As String
-    Dim OutLAsTxtLayer As String
+    Dim OutLasTxtLayer As String
 
     ''' <summary>
     ''' Index 0 is unused. The LayT values 1 to 4 used by the Make* methods index these
@@ -178,12 +178,12 @@ Public Class Menu
         OutKonturLayer = "Kontur"
         OutBiegeLayer = "Biegelinie"
         OutGravurLayer = "Gravur"
-        OutLAsTxtLayer = "LaserText"
+        OutLasTxtLayer = "LaserText"
 
         sLayerName(1) = OutKonturLayer
         sLayerName(2) = OutBiegeLayer
         sLayerName(3) = OutGravurLayer
-        sLayerName(4) = OutLAsTxtLayer
+        sLayerName(4) = OutLasTxtLayer
 
         ' Colour values use the padded group-value layout of DXF. The numbers are AutoCAD colour
         ' indices: 4 cyan, 3 green, 2 yellow.
