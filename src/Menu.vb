@@ -596,9 +596,9 @@ Public Class Menu
         ArcCenter = CType(PolarPoints(P1, Mittelpunktwinkel, Math.Abs(ArcRad)), Point2d)
 
         ' DXF arcs always run counter-clockwise from group 50 to group 51. A negative bulge runs
-        ' clockwise from P1 to P2, so start and end swap. In the bulge 0.4142 example above, the
-        ' angles are 225° to P1 and 315° to P2. The angles stay in radians, and the caller
-        ' converts them to degrees.
+        ' clockwise from P1 to P2, so start and end swap. P1 (0,0), P2 (100,0) and bulge 0.4142
+        ' give the centre (50,50) and the angles 225° to P1 and 315° to P2. The angles stay in
+        ' radians, and the caller converts them to degrees.
         If ArcBulge < 0 Then
             FiStart = ArcCenter.GetVectorTo(P2).Angle
             FiEnd = ArcCenter.GetVectorTo(P1).Angle
