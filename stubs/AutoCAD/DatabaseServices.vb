@@ -58,10 +58,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public Sub Save()
-            SaveAs(Filename, True, DwgVersion.AC1024, SecurityParameters)
-        End Sub
-
         ''' <summary>Writes the drawing to the file and makes that its file; a write that fails throws.</summary>
         Public Sub SaveAs(path As String, bakAndRename As Boolean, version As DwgVersion, security As SecurityParameters)
             File.WriteAllLines(path, Entities.Select(Function(e) String.Join(";", e.Fields)))
